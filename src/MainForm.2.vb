@@ -417,10 +417,10 @@ Partial Public Class MainForm
 
         ' Negative sizes count as zero in the total.
         Dim totalSizeB As Long = _items.Sum(Function(x) Math.Max(0L, x.OriginalSizeBytes))
-        Dim gpsCount As Integer = _items.Count(Function(x) x.PrivacyRisk = PrivacyRiskLevel.GpsDetected)
+        Dim gpsCount As Integer = _items.AsEnumerable().Count(Function(x) x.PrivacyRisk = PrivacyRiskLevel.GpsDetected)
         ' Failed items with Unknown risk are left out because they were never checked.
         ' NotFullyChecked always counts.
-        Dim unknownCount As Integer = _items.Count(Function(x) x.PrivacyRisk = PrivacyRiskLevel.NotFullyChecked OrElse
+        Dim unknownCount As Integer = _items.AsEnumerable().Count(Function(x) x.PrivacyRisk = PrivacyRiskLevel.NotFullyChecked OrElse
                                                                 (x.PrivacyRisk = PrivacyRiskLevel.Unknown AndAlso x.Status <> ItemProcessStatus.Failed))
 
         If totalCount = 0 Then

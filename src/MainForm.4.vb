@@ -80,10 +80,10 @@ Partial Public Class MainForm
         bbiCancelOptimize.Enabled = False
 
         ' 既存一覧に登録済みの元パス集合（追加時の重複排除に使用・大文字小文字を無視して比較）
-        Dim existingPaths = New HashSet(Of String)(_items.Select(Function(x) x.OriginalPath), StringComparer.OrdinalIgnoreCase)
+        Dim existingPaths = New HashSet(Of String)(_items.Select(Function(x) x.SourcePath), StringComparer.OrdinalIgnoreCase)
 
         ' 追加で重いフォルダ列挙は専用スレッドへ逃がして UI をブロックしない
-        Dim enumerated As List(Of String) = Await Task.Run(Function() EnumerateNewImagePaths(rawPaths, existingPaths))
+        Dim enumerated As List(Of String) = Await Task.Run(Function() ExifInspectService.ExpandDroppedPaths(rawPaths, existingPaths))
 
         ' 途中でキャンセル（画面クローズ）された場合は後続の UI 更新を行わない
         If CloseIfRequestedAfterWork() Then Return
@@ -170,7 +170,7 @@ Partial Public Class MainForm
         If CloseIfRequestedAfterWork() Then Return
 
         ' スキャン完了サマリ
-        Dim gpsDetected As Integer = newItems.Count(Function(x) x.Status = ItemProcessStatus.GpsDetected)
+        Dim gpsDetected As Integer = newItems.AsEnumerable().Count(Function(x) x.PrivacyRisk = PrivacyRiskLevel.GpsDetected)
         If wasCanceled Then
             ' The count includes unscanned rows, since every new item stays in the list after
             ' cancellation.
@@ -182,6 +182,17 @@ Partial Public Class MainForm
         End If
         SetProgressPercent(0)
     End Function
+
+    ''' <summary>
+    ''' Progress of the scan and the batch. Progress(Of T) calls it on the UI thread: it shows the
+    ''' message and percent, and repaints the updated row, since the list's change notifications
+    ''' are off during the work.
+    ''' </summary>
+    Private Sub OnProgressChanged(info As OptimizeProgressInfo)
+        SetStatusMessage(info.Message)
+        SetProgressPercent(info.Percent)
+        gvImages.RefreshRow(_items.IndexOf(info.UpdatedItem))
+    End Sub
 
     ''' <summary>一括軽量化（変換）実行</summary>
     Private Async Sub bbiRunOptimize_ItemClick(sender As Object, e As ItemClickEventArgs) Handles bbiRunOptimize.ItemClick

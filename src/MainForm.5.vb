@@ -31,7 +31,7 @@ Partial Public Class MainForm
             Return
         End If
 
-        Dim gpsPreCount As Integer = _items.Count(Function(x) x.HasGps)
+        Dim gpsPreCount As Integer = _items.AsEnumerable().Count(Function(x) x.HasGps)
         If Not options.StripMetadata AndAlso gpsPreCount > 0 Then
             If XtraMessageBox.Show(Me,
                                    String.Format(CultureInfo.InvariantCulture, "GPS位置情報を含む画像が {0}件 検出されていますが、「GPS・EXIF完全削除」がOFFになっています。" & Environment.NewLine & "位置情報を残したまま変換を続行しますか？", gpsPreCount),
@@ -55,9 +55,9 @@ Partial Public Class MainForm
         _workCts = New CancellationTokenSource()
         SetBusyState(True, String.Format(CultureInfo.InvariantCulture, "一括軽量化を開始しています... (0/{0})", targetItems.Count))
         SetProgressPercent(0)
-        ' Progress is created here on the UI thread, so OnOptimizeProgress runs on the UI thread
+        ' Progress is created here on the UI thread, so OnProgressChanged runs on the UI thread
         ' and can update controls directly.
-        Dim progress As IProgress(Of OptimizeProgressInfo) = New Progress(Of OptimizeProgressInfo)(AddressOf OnOptimizeProgress)
+        Dim progress As IProgress(Of OptimizeProgressInfo) = New Progress(Of OptimizeProgressInfo)(AddressOf OnProgressChanged)
         Dim summary As BatchOptimizeSummary = Nothing
 
         ' Item change notifications stay off while the service updates items; RefreshData below

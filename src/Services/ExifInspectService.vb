@@ -60,7 +60,7 @@ Public NotInheritable Class ExifInspectService
             Next
         End If
 
-        For Each input In inputPaths
+        For Each input As String In inputPaths
             If String.IsNullOrWhiteSpace(input) Then
                 Continue For
             End If

@@ -60,7 +60,7 @@ Namespace Services
         Public Shared Function GetDpiScale(targetForm As Form) As Double
             ' A null form is treated as the Windows baseline of 96 DPI, so the scale is 1.0.
             If targetForm Is Nothing Then Return 1.0
-            Dim dpi As Integer = targetForm.DeviceDpi
+            Dim dpi As Integer = DirectCast(targetForm, DevExpress.XtraEditors.XtraForm).DeviceDpi
             ' A DeviceDpi of zero or less falls back to 96. For example, 144 DPI gives a scale of
             ' 1.5.
             If dpi <= 0 Then dpi = 96

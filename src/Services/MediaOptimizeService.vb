@@ -22,7 +22,7 @@ Public Class MediaOptimizeService
                             ' Runs before the first MagickImage is created.
                             MagickNativeLoader.Configure()
 
-                            Dim stopwatch = Stopwatch.StartNew()
+                            Dim stopwatch = Diagnostics.Stopwatch.StartNew()
                             Dim summary As New BatchOptimizeSummary() With {.TotalCount = items.Count}
 
                             ' An empty list returns before the output folder check, so it never

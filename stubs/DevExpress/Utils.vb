@@ -286,3 +286,21 @@ Namespace DevExpress.LookAndFeel
         Public Property UseDefaultLookAndFeel As Boolean = True
     End Class
 End Namespace
+
+Namespace DevExpress.XtraEditors.Controls
+    Public Enum BorderStyles
+        [Default]
+        NoBorder
+        Simple
+        Flat
+        HotFlat
+        UltraFlat
+        Style3D
+        Office2003
+    End Enum
+
+    Public Enum ProgressViewStyle
+        Solid
+        Broken
+    End Enum
+End Namespace
