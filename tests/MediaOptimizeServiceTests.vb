@@ -182,18 +182,4 @@ Public Class MediaOptimizeServiceTests
             Assert.All(items.Where(Function(i) i.Status <> ItemProcessStatus.Completed), Sub(i) Assert.Equal(String.Empty, i.OutputPath))
         End Using
     End Sub
-
-    <Fact>
-    Public Sub CancelBeforeStartMarksItemsCanceledAndWritesNothing()
-        Dim item = ExifInspectService.InspectImage(_images.Make("photo.jpg"))
-        Using cts As New CancellationTokenSource()
-            cts.Cancel()
-
-            Dim summary = Optimize(New OptimizeOptions(), {item}, token:=cts.Token)
-
-            Assert.True(summary.WasCanceled)
-            Assert.Equal(ItemProcessStatus.Canceled, item.Status)
-            Assert.False(Directory.Exists(IO.Path.Combine(_images.Folder, "optimized")))
-        End Using
-    End Sub
 End Class

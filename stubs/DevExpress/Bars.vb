@@ -424,8 +424,12 @@ Namespace DevExpress.XtraBars
         Private Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
             Const WM_KEYDOWN As Integer = &H100, WM_SYSKEYDOWN As Integer = &H104
             If m.Msg <> WM_KEYDOWN AndAlso m.Msg <> WM_SYSKEYDOWN Then Return False
+            ' Without a window manager (Xvfb) a key can come with no window after a dialog closed;
+            ' it then belongs to the form opened last.
             Dim target As Control = Control.FromChildHandle(m.HWnd)
-            If target Is Nothing OrElse target.FindForm() IsNot Form Then Return False
+            Dim keyForm As Control = If(target IsNot Nothing, target.FindForm(), Nothing)
+            If m.HWnd = IntPtr.Zero AndAlso Application.OpenForms.Count > 0 Then keyForm = Application.OpenForms(Application.OpenForms.Count - 1)
+            If keyForm IsNot Form Then Return False
             Dim keyData As Keys = CType(m.WParam.ToInt32() And &HFFFF, Keys) Or Control.ModifierKeys
             Dim item As BarItem = Items.Find(Function(i) i.ItemShortcut IsNot Nothing AndAlso i.ItemShortcut.Key = keyData AndAlso i.Enabled)
             If item Is Nothing Then Return False

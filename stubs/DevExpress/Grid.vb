@@ -588,8 +588,11 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 If Not args.Handled Then
                     cellAppearance.FillRectangle(args.Cache, bounds)
                     Dim textBounds As New Rectangle(bounds.X + 4, bounds.Y, bounds.Width - 8, bounds.Height)
+                    Dim flags = cellAppearance.TextOptions.ToTextFormatFlags()
+                    ' Cells show one line unless wrapping is asked for (Mono's TextRenderer wraps otherwise).
+                    If cellAppearance.TextOptions.WordWrap <> WordWrap.Wrap Then flags = flags Or TextFormatFlags.SingleLine
                     TextRenderer.DrawText(g, Convert.ToString(e.FormattedValue), cellAppearance.GetFont(_grid.Font), textBounds,
-                                          cellAppearance.GetForeColor(_rowFore), cellAppearance.TextOptions.ToTextFormatFlags())
+                                          cellAppearance.GetForeColor(_rowFore), flags)
                 End If
             Finally
                 g.Restore(state)
