@@ -31,11 +31,13 @@ Public NotInheritable Class UiTestHost
     ''' Mono's WindowsFormsSynchronizationContext posts through one control made on the first thread
     ''' that uses it, so every test's forms live on this one thread.
     ''' </summary>
+    Private Shared ReadOnly TestHome As String = Path.Combine(Path.GetTempPath(), "wipo-ui-home")
+
     Private Shared ReadOnly UiWork As BlockingCollection(Of Action) = StartUiThread()
 
     Private Shared Function StartUiThread() As BlockingCollection(Of Action)
         ' Mono's file dialog keeps its last folder under HOME; the tests' dialogs keep theirs apart.
-        Environment.SetEnvironmentVariable("HOME", Path.Combine(Path.GetTempPath(), "wipo-ui-home"))
+        Environment.SetEnvironmentVariable("HOME", TestHome)
         Dim work As New BlockingCollection(Of Action)()
         Dim uiThread As New Thread(
             Sub()
@@ -51,6 +53,9 @@ Public NotInheritable Class UiTestHost
     End Function
 
     Public Shared Sub Run(body As Action(Of String))
+        ' A fresh file dialog starts in the working folder, where it has no thumbnails to make.
+        Dim monoConfig = Path.Combine(TestHome, ".mono")
+        If Directory.Exists(monoConfig) Then Directory.Delete(monoConfig, True)
         WebImagePrivacyOptimizer.Services.MonoNativeLibraryLoader.PreloadMagickNative()
         Dim failure As Exception = Nothing
         Dim workFolder As String = Path.Combine(Path.GetTempPath(), "wipo-ui-" & Guid.NewGuid().ToString("N"))
@@ -133,14 +138,28 @@ Public NotInheritable Class UiTestHost
         End If
     End Sub
 
-    ''' <summary>Processes window messages until the condition holds; fails after the timeout.</summary>
+    ''' <summary>Runs the message loop until the condition holds; fails after the timeout.</summary>
     Public Shared Sub PumpUntil(condition As Func(Of Boolean), Optional timeoutSeconds As Integer = 60)
+        If condition() Then Return
         Dim deadline = DateTime.UtcNow.AddSeconds(timeoutSeconds)
-        Do Until condition()
-            If DateTime.UtcNow > deadline Then Throw New TimeoutException("The form did not reach the expected state in time.")
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Loop
+        Dim timedOut As Boolean = False
+        Using loopContext As New ApplicationContext(), check As New Windows.Forms.Timer With {.Interval = 10}
+            AddHandler check.Tick,
+                Sub()
+                    timedOut = DateTime.UtcNow > deadline
+                    If timedOut OrElse condition() Then
+                        check.Stop()
+                        loopContext.ExitThread()
+                    End If
+                End Sub
+            check.Start()
+            Application.Run(loopContext)
+        End Using
+        If timedOut Then
+            Dim main = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
+            Throw New TimeoutException("The form did not reach the expected state in time. Status: " &
+                If(main Is Nothing, "(no window)", main.bsiStatusMessage.Caption) & " Boxes: " & String.Join(" / ", MessageBoxTexts))
+        End If
     End Sub
 
     ''' <summary>Shows the main window and waits until its Load has run.</summary>
