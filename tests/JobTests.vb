@@ -420,3 +420,26 @@ Public Class JobTests
             End Sub)
     End Sub
 End Class
+
+''' <summary>The settings dialog's rule for a chosen destination folder.</summary>
+Public Class SettingsDialogRuleTests
+
+    <Fact>
+    Public Sub OkRefusesACustomDestinationWithoutAFolderAndOffersThePicker()
+        UiTestHost.Run(
+            Sub(folder)
+                Dim dialog As New SettingsDialog(New OptimizeOptions With {.UseSourceOptimizedSubfolder = False})
+                dialog.Show()
+                UiTestHost.FileDialogAnswers.Enqueue(folder)
+                UiTestHost.FindButton(dialog, "OK").PerformClick()
+                Assert.Equal({"保存先フォルダ未指定"}, UiTestHost.MessageBoxTexts.Select(Function(t) t.Split("|"c)(0)).ToArray())
+                Assert.Equal(DialogResult.None, dialog.DialogResult)
+                Assert.Equal(folder, dialog.btnEditOutputFolder.Text)
+
+                UiTestHost.FindButton(dialog, "OK").PerformClick()
+                Assert.Equal(DialogResult.OK, dialog.DialogResult)
+                Assert.False(dialog.ResultOptions.UseSourceOptimizedSubfolder)
+                Assert.Equal(folder, dialog.ResultOptions.CustomOutputDirectory)
+            End Sub)
+    End Sub
+End Class
