@@ -261,17 +261,48 @@ Namespace DevExpress.XtraEditors
         Public Property StyleController As Object
     End Class
 
+    ''' <summary>
+    ''' An EditValue set while the designer initializes an editor, before its range: it is kept and
+    ''' applied once initialization ends.
+    ''' </summary>
+    Friend Class DeferredEditValue
+        Private ReadOnly _apply As Action(Of Object)
+        Private _initializing As Boolean
+        Private _pendingValue As Object
+
+        Friend Sub New(apply As Action(Of Object))
+            _apply = apply
+        End Sub
+
+        Friend Sub SetValue(newValue As Object)
+            If _initializing Then
+                _pendingValue = newValue
+            Else
+                _apply(newValue)
+            End If
+        End Sub
+
+        Friend Sub SetInitializing(initializing As Boolean)
+            _initializing = initializing
+            If Not initializing AndAlso _pendingValue IsNot Nothing Then
+                Dim pending As Object = _pendingValue
+                _pendingValue = Nothing
+                _apply(pending)
+            End If
+        End Sub
+    End Class
+
     ''' <summary>A track bar whose EditValue is its Value; EditValueChanged follows ValueChanged.</summary>
     Public Class TrackBarControl
         Inherits TrackBar
 
-        Private _initializing As Boolean
-        Private _pendingValue As Object
+        Private ReadOnly _editValue As DeferredEditValue
 
         Public Event EditValueChanged As EventHandler
 
         Public Sub New()
             Properties = New RepositoryItemTrackBar(Me)
+            _editValue = New DeferredEditValue(Sub(newValue) Me.Value = Math.Max(Minimum, Math.Min(Maximum, Convert.ToInt32(newValue))))
             ' Mono raises ValueChanged without calling OnValueChanged, so the event is followed instead.
             AddHandler ValueChanged, Sub(sender, e) RaiseEvent EditValueChanged(Me, EventArgs.Empty)
         End Sub
@@ -279,66 +310,45 @@ Namespace DevExpress.XtraEditors
         Public ReadOnly Property Properties As RepositoryItemTrackBar
         Public Property StyleController As Object
 
-        ''' <summary>Set before the range during initialization, it is applied once the range is.</summary>
         Public Property EditValue As Object
             Get
                 Return Me.Value
             End Get
             Set(newValue As Object)
-                If _initializing Then
-                    _pendingValue = newValue
-                Else
-                    Me.Value = Math.Max(Minimum, Math.Min(Maximum, Convert.ToInt32(newValue)))
-                End If
+                _editValue.SetValue(newValue)
             End Set
         End Property
 
         Friend Sub SetInitializing(initializing As Boolean)
-            _initializing = initializing
-            If Not initializing AndAlso _pendingValue IsNot Nothing Then
-                Dim pending As Object = _pendingValue
-                _pendingValue = Nothing
-                EditValue = pending
-            End If
+            _editValue.SetInitializing(initializing)
         End Sub
-
     End Class
 
     ''' <summary>A NumericUpDown whose EditValue is its Value.</summary>
     Public Class SpinEdit
         Inherits NumericUpDown
 
-        Private _initializing As Boolean
-        Private _pendingValue As Object
+        Private ReadOnly _editValue As DeferredEditValue
 
         Public Sub New()
             Properties = New RepositoryItemSpinEdit(Me)
+            _editValue = New DeferredEditValue(Sub(newValue) Me.Value = Math.Max(Minimum, Math.Min(Maximum, Convert.ToDecimal(newValue))))
         End Sub
 
         Public ReadOnly Property Properties As RepositoryItemSpinEdit
         Public Property StyleController As Object
 
-        ''' <summary>Set before the range during initialization, it is applied once the range is.</summary>
         Public Property EditValue As Object
             Get
                 Return Me.Value
             End Get
             Set(newValue As Object)
-                If _initializing Then
-                    _pendingValue = newValue
-                Else
-                    Me.Value = Math.Max(Minimum, Math.Min(Maximum, Convert.ToDecimal(newValue)))
-                End If
+                _editValue.SetValue(newValue)
             End Set
         End Property
 
         Friend Sub SetInitializing(initializing As Boolean)
-            _initializing = initializing
-            If Not initializing AndAlso _pendingValue IsNot Nothing Then
-                Dim pending As Object = _pendingValue
-                _pendingValue = Nothing
-                EditValue = pending
-            End If
+            _editValue.SetInitializing(initializing)
         End Sub
     End Class
 
