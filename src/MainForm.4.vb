@@ -186,9 +186,12 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Progress of the scan and the batch. Progress(Of T) calls it on the UI thread: it shows the
     ''' message and percent, and repaints the updated row, since the list's change notifications
-    ''' are off during the work.
+    ''' are off during the work. A report still queued when the work has ended is dropped: when the
+    ''' work finishes before it is awaited, the code after the Await runs first and has already
+    ''' shown the closing status.
     ''' </summary>
     Private Sub OnProgressChanged(info As OptimizeProgressInfo)
+        If Not _isBusy Then Return
         SetStatusMessage(info.Message)
         SetProgressPercent(info.Percent)
         gvImages.RefreshRow(_items.IndexOf(info.UpdatedItem))
