@@ -28,10 +28,7 @@ Public Class JobTests
         WaitForScan(form)
     End Sub
 
-    ''' <summary>
-    ''' Waits until the rows are scanned and the form takes commands again. (On Mono a progress
-    ''' report may reach the status bar after the closing summary, so its text is no signal.)
-    ''' </summary>
+    ''' <summary>Waits until the rows are scanned and the form takes commands again.</summary>
     Private Shared Sub WaitForScan(form As MainForm)
         UiTestHost.PumpUntil(Function() Rows(form).Count > 0 AndAlso UiTestHost.FindItem(form, "画像を追加").Enabled AndAlso
                                         Rows(form).All(Function(r) r.Status <> ItemProcessStatus.Scanning))
@@ -106,6 +103,7 @@ Public Class JobTests
                     Assert.Equal("400 × 300", gpsRow.ResolutionText)
                     Assert.Equal("安全（メタデータなし）", Rows(form).Single(Function(r) r.FileName = "plain.png").PrivacyBadgeText)
                     Assert.Equal("⚠ GPS位置情報検出: 1件（要削除）", form.lblHeaderGpsAlert.Text)
+                    Assert.Equal("スキャン完了：2件追加（⚠ GPS検出 1件）", Status(form))
                     Assert.False(form.pnlDropOverlay.Visible)
 
                     ' The same file again adds nothing and says so.
@@ -133,6 +131,7 @@ Public Class JobTests
 
                     Assert.Equal({Path.Combine(images.Folder, "a.jpg"), Path.Combine(images.Folder, "trip", "b.webp")},
                                  Rows(form).Select(Function(r) r.SourcePath).OrderBy(Function(p) p).ToArray())
+                    Assert.Equal("スキャン完了：2件追加。「一括軽量化を実行」で変換できます。", Status(form))
                 End Using
             End Sub)
     End Sub
@@ -151,6 +150,7 @@ Public Class JobTests
 
                     DropAndScan(form, photo, Path.Combine(images.Folder, "more"), photo)
                     Assert.Equal(2, Rows(form).Count)
+                    Assert.StartsWith("スキャン完了：2件追加。", Status(form))
 
                     UiTestHost.FindItem(form, "一括軽量化を実行").PerformClick()
                     Dim busyEnter As New DragEventArgs(New DataObject(DataFormats.FileDrop, {photo}), 0, 0, 0, DragDropEffects.All, DragDropEffects.None)
@@ -172,6 +172,7 @@ Public Class JobTests
                     DropAndScan(form, wide, small)
                     form.cboResizePreset.SelectedIndex = 2 ' 横幅 1200px
                     Assert.True(RunBatch(form))
+                    Assert.StartsWith("処理完了：2件中 2件成功（", Status(form))
 
                     Dim outputFolder = Path.Combine(images.Folder, "optimized")
                     Dim wideOut = ExifInspectService.InspectImage(Path.Combine(outputFolder, "wide.webp"))
@@ -206,6 +207,7 @@ Public Class JobTests
                     UiTestHost.FindItems(form, "キャンセル").First(Function(i) TypeOf i Is ToolStripButton).PerformClick()
                     UiTestHost.PumpUntil(Function() form.pnlSummaryCard.Visible)
                     Assert.StartsWith("処理を途中でキャンセルしました", form.lblSummaryCaption.Text)
+                    Assert.Matches("^キャンセル中断：成功 \d件 / キャンセル [1-8]件 / 失敗 0件$", Status(form))
                     Assert.Contains(Rows(form), Function(r) r.Status = ItemProcessStatus.Canceled)
 
                     ' Closing while busy asks, then closes once the running image is done.

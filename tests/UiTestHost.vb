@@ -73,6 +73,8 @@ Public NotInheritable Class UiTestHost
                     dialogWatcher.Start()
                     Try
                         body(workFolder)
+                        ' As under the program's own loop, Progress and Await must post back to this thread.
+                        Assert.IsType(Of WindowsFormsSynchronizationContext)(SynchronizationContext.Current)
                     Catch ex As Exception
                         failure = ex
                     Finally
@@ -138,28 +140,22 @@ Public NotInheritable Class UiTestHost
         End If
     End Sub
 
-    ''' <summary>Runs the message loop until the condition holds; fails after the timeout.</summary>
+    ''' <summary>
+    ''' Pumps the thread's messages until the condition holds; fails after the timeout. (A nested
+    ''' Application.Run would leave Mono's thread with a plain SynchronizationContext, and Progress
+    ''' and Await would then touch the forms from pool threads.)
+    ''' </summary>
     Public Shared Sub PumpUntil(condition As Func(Of Boolean), Optional timeoutSeconds As Integer = 60)
-        If condition() Then Return
         Dim deadline = DateTime.UtcNow.AddSeconds(timeoutSeconds)
-        Dim timedOut As Boolean = False
-        Using loopContext As New ApplicationContext(), check As New Windows.Forms.Timer With {.Interval = 10}
-            AddHandler check.Tick,
-                Sub()
-                    timedOut = DateTime.UtcNow > deadline
-                    If timedOut OrElse condition() Then
-                        check.Stop()
-                        loopContext.ExitThread()
-                    End If
-                End Sub
-            check.Start()
-            Application.Run(loopContext)
-        End Using
-        If timedOut Then
-            Dim main = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
-            Throw New TimeoutException("The form did not reach the expected state in time. Status: " &
-                If(main Is Nothing, "(no window)", main.bsiStatusMessage.Caption) & " Boxes: " & String.Join(" / ", MessageBoxTexts))
-        End If
+        Do Until condition()
+            If DateTime.UtcNow > deadline Then
+                Dim main = Application.OpenForms.OfType(Of MainForm)().FirstOrDefault()
+                Throw New TimeoutException("The form did not reach the expected state in time. Status: " &
+                    If(main Is Nothing, "(no window)", main.bsiStatusMessage.Caption) & " Boxes: " & String.Join(" / ", MessageBoxTexts))
+            End If
+            Application.DoEvents()
+            Thread.Sleep(5)
+        Loop
     End Sub
 
     ''' <summary>Shows the main window and waits until its Load has run.</summary>
