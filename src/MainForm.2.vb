@@ -31,7 +31,9 @@ Partial Public Class MainForm
                     e.Cancel = True
                     Return
                 End If
-                ' Yes leaves e.Cancel False, so the form closes while work is still running.
+                ' Yes leaves e.Cancel False, so the form closes while work is still running; its
+                ' bounds are saved first.
+                FormLocationHelper.SaveMainFormBounds(Me)
                 Return
             Else
                 Dim closeResult = XtraMessageBox.Show(Me, "現在処理を実行中です。処理を中断してアプリケーションを終了しますか？", "終了確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
@@ -42,8 +44,11 @@ Partial Public Class MainForm
             End If
 
             ' The modal message box keeps the message loop running, so the work can finish while
-            ' it is open; re-check before cancelling.
-            If Not Me._isBusy Then Return
+            ' it is open; re-check before cancelling. The close then goes ahead and saves the bounds.
+            If Not Me._isBusy Then
+                FormLocationHelper.SaveMainFormBounds(Me)
+                Return
+            End If
 
             If Me._workCts IsNot Nothing Then Me._workCts.Cancel()
 
