@@ -490,6 +490,7 @@ Public Class ImageItem
         Set(value As String)
             If SetField(_errorMessage, If(value, String.Empty)) Then
                 OnPropertyChanged(NameOf(StatusText))
+                OnPropertyChanged(NameOf(PrivacyBadgeText))
             End If
         End Set
     End Property
