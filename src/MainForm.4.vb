@@ -129,6 +129,7 @@ Partial Public Class MainForm
 
         Dim progress As IProgress(Of OptimizeProgressInfo) = New Progress(Of OptimizeProgressInfo)(AddressOf OnProgressChanged)
         Dim wasCanceled As Boolean = False
+        Dim scanFailed As Boolean = False
         ' スキャン中のコレクション通知をすべて一括抑制する（グリッド全再描画・各行通知を防ぐ）
         SuspendItemChangeNotifications()
         Try
@@ -136,6 +137,7 @@ Partial Public Class MainForm
         Catch oce As OperationCanceledException
             ' キャンセル時は未解析行（Scanning のまま）を後処理でリセットする
         Catch ex As Exception
+            scanFailed = True
             XtraMessageBox.Show(Me, "画像のスキャン中に予期しないエラーが発生しました。" & Environment.NewLine & ex.Message,
                                 "スキャンエラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
@@ -171,9 +173,9 @@ Partial Public Class MainForm
 
         ' スキャン完了サマリ
         Dim gpsDetected As Integer = newItems.AsEnumerable().Count(Function(x) x.PrivacyRisk = PrivacyRiskLevel.GpsDetected)
-        If wasCanceled Then
+        If wasCanceled OrElse scanFailed Then
             ' The count includes unscanned rows, since every new item stays in the list after
-            ' cancellation.
+            ' cancellation or an error.
             SetStatusMessage(String.Format(CultureInfo.InvariantCulture, "スキャン中断：{0}件を追加しました（未解析の画像あり）", newItems.Count), False, Nothing)
         ElseIf gpsDetected > 0 Then
             SetStatusMessage(String.Format(CultureInfo.InvariantCulture, "スキャン完了：{0}件追加（⚠ GPS検出 {1}件）", newItems.Count, gpsDetected), True, Nothing)
