@@ -230,7 +230,7 @@ Partial Public Class MainForm
             ' A height of 0 in MaximumSize leaves the height unconstrained; only the width is
             ' capped.
             splitMain.Panel1.MaximumSize = New Size(maxWidthPx, 0)
-            splitMain.Panel1.MinSize = LeftPaneLogicalMinWidth
+            splitMain.Panel1.MinSize = minWidthPx
 
             ' The logical value is set first and then corrected against the measured width below,
             ' rather than assigning the scaled value directly.
