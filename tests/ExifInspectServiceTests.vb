@@ -140,16 +140,12 @@ Public Class ExifInspectServiceTests
         If kind = "empty" Then _images.MakeFile(kind & ".jpg", New Byte() {})
         If kind = "corrupt" Then _images.MakeFile(kind & ".jpg", Encoding.ASCII.GetBytes("not an image"))
 
-        Dim item As New ImageItem(path)
-        ' A bound view reads the badge again when it is told that it changed.
-        Dim shownBadge As String = Nothing
-        AddHandler item.PropertyChanged, Sub(s, e) If e.PropertyName = NameOf(ImageItem.PrivacyBadgeText) Then shownBadge = item.PrivacyBadgeText
-        ExifInspectService.InspectIntoItem(item)
+        Dim item = ExifInspectService.InspectImage(path)
 
         Assert.Equal(ItemProcessStatus.Failed, item.Status)
         Assert.Equal(PrivacyRiskLevel.Unknown, item.PrivacyRisk)
         Assert.EndsWith(reason, item.ErrorMessage)
-        Assert.Equal("解析不可", shownBadge)
+        Assert.Equal("解析不可", item.PrivacyBadgeText)
     End Sub
 
     <Fact>

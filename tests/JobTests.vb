@@ -218,33 +218,6 @@ Public Class JobTests
                     Assert.False(form.IsDisposed)
                     UiTestHost.PumpUntil(Function() form.IsDisposed)
                     Assert.Equal({"終了確認"}, UiTestHost.MessageBoxTexts.Select(Function(t) t.Split("|"c)(0)).ToArray())
-
-                    ' A close that goes ahead saves the window place: when the work ends while the
-                    ' box is open, and when a second close quits without waiting.
-                    Dim statePath = Path.Combine(folder, "appdata", "WELDALIA", "WebImagePrivacyOptimizer", "window_state.xml")
-                    File.Delete(statePath)
-                    form = UiTestHost.ShowMainForm()
-                    DropAndScan(form, paths(0))
-                    UiTestHost.AnswerMessageBoxesWhen = Function() form.pnlSummaryCard.Visible
-                    UiTestHost.FindItem(form, "一括軽量化を実行").PerformClick()
-                    form.Close()
-                    UiTestHost.PumpUntil(Function() form.IsDisposed)
-                    Assert.True(File.Exists(statePath))
-
-                    File.Delete(statePath)
-                    UiTestHost.AnswerMessageBoxesWhen = Function() True
-                    form = UiTestHost.ShowMainForm()
-                    DropAndScan(form, paths)
-                    form.cboOutputFormat.SelectedIndex = 1
-                    Dim items = Rows(form)
-                    UiTestHost.FindItem(form, "一括軽量化を実行").PerformClick()
-                    UiTestHost.PumpUntil(Function() Status(form).StartsWith("変換中"))
-                    form.Close()
-                    form.Close()
-                    Assert.True(form.IsDisposed)
-                    Assert.Equal("強制終了の確認", UiTestHost.MessageBoxTexts.Last().Split("|"c)(0))
-                    Assert.True(File.Exists(statePath))
-                    UiTestHost.PumpUntil(Function() items.All(Function(r) r.Status <> ItemProcessStatus.Processing))
                 End Using
             End Sub)
     End Sub

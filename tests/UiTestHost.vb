@@ -21,9 +21,6 @@ Public NotInheritable Class UiTestHost
     ''' <summary>The answer given to the next message boxes.</summary>
     Public Shared MessageBoxAnswer As DialogResult = DialogResult.OK
 
-    ''' <summary>Message boxes stay open until this holds.</summary>
-    Public Shared AnswerMessageBoxesWhen As Func(Of Boolean) = Function() True
-
     ''' <summary>What to type into the next file or folder dialogs, one entry a dialog step.</summary>
     Public Shared ReadOnly FileDialogAnswers As New Queue(Of String)()
 
@@ -66,7 +63,6 @@ Public NotInheritable Class UiTestHost
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", Path.Combine(workFolder, "appdata"))
         MessageBoxTexts.Clear()
         MessageBoxAnswer = DialogResult.OK
-        AnswerMessageBoxesWhen = Function() True
         FileDialogAnswers.Clear()
         DialogActions.Clear()
         Dim finished As New ManualResetEventSlim(False)
@@ -104,7 +100,7 @@ Public NotInheritable Class UiTestHost
 
     Private Shared Sub AnswerOpenDialogs(sender As Object, e As EventArgs)
         For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
-            If dialog.GetType().Name = "MessageBoxForm" AndAlso AnswerMessageBoxesWhen() Then
+            If dialog.GetType().Name = "MessageBoxForm" Then
                 ' The message text is drawn, not held by a child control; it is the form's other
                 ' string field.
                 Dim bodyText = dialog.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic) _
