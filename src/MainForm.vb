@@ -21,7 +21,7 @@ Partial Public Class MainForm
     Private Const LeftPaneLogicalMaxWidth As Integer = 260
 #End Region
 
-#Region "行背景色定数 - 案C（罫線分離型）"
+#Region "行背景色定数"
     ''' <summary>
     ''' Each privacy level (GPS, warning, safe) has its own row, selected-row, text and badge-border
     ''' colour. Change them together to keep the rows readable.
@@ -92,8 +92,8 @@ Partial Public Class MainForm
     '   ボタン定義 - 画像グリッド右クリックメニュー
     '   メインレイアウト - 書き出し設定
     '   メインレイアウト - 右ペイン（ヘッダー行・グリッド・空状態オーバーレイ）
-    '   グリッドコントロール（案A 簡易グリッド）
-    '   処理完了サマリーカード（案A ローカル通知型）
+    '   グリッドコントロール
+    '   処理完了サマリーカード
 
     Public Sub New()
         InitializeComponent()
