@@ -93,24 +93,24 @@ Public Class ImageItem
         End Get
         Set(value As String)
             ' Null becomes an empty string, so the path fields are never Nothing.
-            Dim samePath As String = If(value, String.Empty)
+            Dim newPath As String = If(value, String.Empty)
 
             ' The comparison is ordinal, so a path that differs only in letter case counts as a
             ' change. An identical path returns early without raising any events.
-            If String.Equals(_sourcePath, samePath, StringComparison.Ordinal) Then
+            If String.Equals(_sourcePath, newPath, StringComparison.Ordinal) Then
                 Return
             End If
 
-            _sourcePath = samePath
+            _sourcePath = newPath
             ' The derived fields are written directly rather than through SetField, so their
             ' change events must be raised by hand below. Keep those raises in step with these
             ' assignments.
-            _fileName = If(String.IsNullOrEmpty(samePath), String.Empty, Path.GetFileName(samePath))
+            _fileName = If(String.IsNullOrEmpty(newPath), String.Empty, Path.GetFileName(newPath))
             ' Path.GetDirectoryName returns Nothing for a root path, so it falls back to an empty
             ' string.
-            _sourceDirectory = If(Not String.IsNullOrEmpty(samePath), If(Path.GetDirectoryName(samePath), String.Empty), String.Empty)
+            _sourceDirectory = If(Not String.IsNullOrEmpty(newPath), If(Path.GetDirectoryName(newPath), String.Empty), String.Empty)
             ' The extension is lower-cased for comparison, so "IMG.JPG" gives ".jpg".
-            _sourceExtension = If(String.IsNullOrEmpty(samePath), String.Empty, Path.GetExtension(samePath).ToLowerInvariant())
+            _sourceExtension = If(String.IsNullOrEmpty(newPath), String.Empty, Path.GetExtension(newPath).ToLowerInvariant())
 
             ' With no argument, CallerMemberName supplies "SourcePath".
             OnPropertyChanged()
