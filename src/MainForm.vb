@@ -240,7 +240,7 @@ Partial Public Class MainForm
             If splitMain.Panel1.Width > 0 AndAlso Math.Abs(splitMain.Panel1.Width - defaultWidthPx) > 2 Then
                 ' SplitterPosition is scaled by default/actual. Example: default 300px while
                 ' Panel1 reports 240 gives ratio 1.25, so 240 becomes 300.
-                Dim fittedRatio As Double = defaultWidthPx / CDbl(splitMain.Panel1.Width)
+                Dim fittedRatio As Double = defaultWidthPx / splitMain.Panel1.Width
                 splitMain.SplitterPosition = CInt(splitMain.SplitterPosition * fittedRatio)
             End If
         Finally
@@ -277,7 +277,7 @@ Partial Public Class MainForm
             Try
                 ' Scales the position by the ratio of the limit to the current width. Example: max
                 ' 325, width 350, position 350 → 350 × 325 / 350 = 325.
-                splitMain.SplitterPosition = CInt(CDbl(splitMain.SplitterPosition) * CDbl(maxWidthPx) / currentWidth)
+                splitMain.SplitterPosition = CInt(splitMain.SplitterPosition * maxWidthPx / currentWidth)
             Finally
                 _isAdjustingSplitter = False
             End Try
@@ -286,7 +286,7 @@ Partial Public Class MainForm
             Try
                 ' Widens the pane to the scaled minimum using the same proportional rule as the
                 ' maximum branch.
-                splitMain.SplitterPosition = CInt(CDbl(splitMain.SplitterPosition) * CDbl(minWidthPx) / currentWidth)
+                splitMain.SplitterPosition = CInt(splitMain.SplitterPosition * minWidthPx / currentWidth)
             Finally
                 _isAdjustingSplitter = False
             End Try

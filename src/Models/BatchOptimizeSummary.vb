@@ -33,7 +33,7 @@ Namespace Models
                 If TotalOriginalBytes <= 0 Then Return 0
                 ' Example: 2,000,000 bytes before and 1,500,000 after gives 500,000 / 2,000,000 ×
                 ' 100 = 25.0.
-                Return (CDbl(SavedBytes) / CDbl(TotalOriginalBytes)) * 100.0
+                Return SavedBytes / TotalOriginalBytes * 100.0
             End Get
         End Property
 

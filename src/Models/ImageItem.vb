@@ -560,7 +560,7 @@ Public Class ImageItem
 
             ' A positive rate is a reduction and a negative rate is growth. For example, 2,000,000
             ' bytes reduced to 500,000 gives 75.0.
-            Return CDbl(_originalSizeBytes - _optimizedSizeBytes) / CDbl(_originalSizeBytes) * 100.0R
+            Return (_originalSizeBytes - _optimizedSizeBytes) / _originalSizeBytes * 100.0R
         End Get
     End Property
 

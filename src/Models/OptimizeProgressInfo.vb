@@ -23,7 +23,7 @@ Public Class OptimizeProgressInfo
             End If
             ' CInt rounds to the nearest whole number, so 3 of 7 gives 42.857, which becomes 43.
             ' The result is clamped in case CompletedCount exceeds TotalCount.
-            Dim p As Integer = CInt(CompletedCount / CDbl(TotalCount) * 100)
+            Dim p As Integer = CInt(CompletedCount / TotalCount * 100)
             Return Math.Max(0, Math.Min(100, p))
         End Get
     End Property

@@ -631,7 +631,7 @@ Public NotInheritable Class ExifInspectService
             Return Double.NaN
         End If
 
-        Return CDbl(value.Numerator) / CDbl(value.Denominator)
+        Return value.Numerator / value.Denominator
     End Function
 
     Private Shared Function GetExifStringValue(exifProfile As IExifProfile, tag As ExifTag(Of String)) As String
