@@ -214,9 +214,8 @@ Public NotInheritable Class ExifInspectService
         End If
 
         Try
-            Dim fileInfo = New FileInfo(item.SourcePath)
             ' If the size cannot be read, the item gets 0 instead of failing the scan.
-            item.OriginalSizeBytes = fileInfo.Length
+            item.OriginalSizeBytes = New FileInfo(item.SourcePath).Length
         Catch
             item.OriginalSizeBytes = 0
         End Try
@@ -574,8 +573,7 @@ Public NotInheritable Class ExifInspectService
             numbers.Add(number)
         Next
 
-        Dim decimalValue As Double
-        decimalValue = numbers(0) + numbers(1) / 60.0R
+        Dim decimalValue As Double = numbers(0) + numbers(1) / 60.0R
         If numbers.Count = 3 Then
             decimalValue += numbers(2) / 3600.0R
         End If

@@ -170,8 +170,7 @@ Public Class MediaOptimizeService
             Dim outputFormatSpec = ResolveOutputFormatSpec(options.OutputFormat, item.SourceExtension)
             Dim resolvedOutputDirectory As String = ResolveOutputDirectory(item, options)
             Directory.CreateDirectory(resolvedOutputDirectory)
-            Dim targetPath As String = ReserveSafeOutputPath(item.SourcePath, resolvedOutputDirectory, outputFormatSpec.Extension, reservedPaths)
-            outputFilePath = targetPath
+            outputFilePath = ReserveSafeOutputPath(item.SourcePath, resolvedOutputDirectory, outputFormatSpec.Extension, reservedPaths)
 
             ' Zero or less means the size is unknown; it is read from disk and stored on the item.
             Dim originalSizeBytes As Long = item.OriginalSizeBytes
@@ -184,7 +183,6 @@ Public Class MediaOptimizeService
             Dim maxWidth = options.GetEffectiveMaxWidth()
             Dim outputWidth = 0
             Dim outputHeight = 0
-            Dim outputSizeBytes = 0L
 
             Using image As New MagickImage(item.SourcePath)
                 cancellationToken.ThrowIfCancellationRequested()
@@ -234,16 +232,15 @@ Public Class MediaOptimizeService
                 ' This is the last cancellation point; once the write starts, the item runs to
                 ' completion or failure.
                 cancellationToken.ThrowIfCancellationRequested()
-                ConfigureFormatAndWrite(image, outputFormatSpec.MagickFormat, quality, targetPath)
+                ConfigureFormatAndWrite(image, outputFormatSpec.MagickFormat, quality, outputFilePath)
 
                 outputWidth = CInt(image.Width)
                 outputHeight = CInt(image.Height)
             End Using
 
-            Dim outputFileInfo As New FileInfo(targetPath)
-            outputSizeBytes = outputFileInfo.Length
+            Dim outputSizeBytes = New FileInfo(outputFilePath).Length
 
-            item.OutputPath = targetPath
+            item.OutputPath = outputFilePath
             item.OutputFormatLabel = outputFormatSpec.DisplayLabel
             item.OptimizedWidth = outputWidth
             item.OptimizedHeight = outputHeight
